@@ -24,5 +24,13 @@ namespace DorraTro
 
         [DispId(2), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
         public virtual extern void StopSimulation();
+
+        public virtual extern event _IStreamerManagerEvents_PenConnectedEventHandler PenConnected;
+
+        public virtual extern event _IStreamerManagerEvents_PenDisconnectedEventHandler PenDisconnected;
+
+        public virtual extern event _IStreamerManagerEvents_NewCoordinateEventHandler NewCoordinate;
+
+        public virtual extern event _IStreamerManagerEvents_PenUpEventHandler PenUp;
     }
 }
