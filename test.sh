@@ -3,7 +3,6 @@
 # Mono, inside Xvfb for the windows. The last line is "N passed, N failed" over all of them.
 set -u
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
 if ! dotnet build PenData.slnx -nologo -v quiet; then
   echo "0 passed, 1 failed"
   exit 1

@@ -61,7 +61,7 @@ namespace StreamerTestCs
 			this.drawPicBox.TabStop = false;
 			this.AutoScaleDimensions = new SizeF(6f, 13f);
 			this.AutoScaleMode = AutoScaleMode.Font;
-			this.AutoSize = true;
+			this.AutoSize = false;
 			this.BackColor = Color.WhiteSmoke;
 			this.ClientSize = new Size(314, 295);
 			this.Controls.Add(this.drawPicBox);
