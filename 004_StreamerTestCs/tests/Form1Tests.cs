@@ -104,19 +104,27 @@ namespace StreamerTestCs.Tests
 			DrawForm drawForm = Open("projectorModeMenuItem");
 			Rectangle screen = Screen.PrimaryScreen.Bounds;
 
-			// Taps on the four targets (left top, right top, left bottom, right bottom), then a
-			// stroke from the first target to the second.
+			// Taps on the four targets (left top, right top, left bottom, right bottom), the first and
+			// the last with more points, then strokes from the first target to the second and from
+			// the third to the fourth.
 			Feed("coord P1 1.2.3.4 1000 1000 100", "coord P1 1.2.3.4 1010 1010 100", "up P1",
 				"coord P1 1.2.3.4 5000 1200 100", "up P1",
 				"coord P1 1.2.3.4 1200 7000 100", "up P1",
 				"coord P1 1.2.3.4 5200 7100 100", "coord P1 1.2.3.4 5300 7200 100", "coord P1 1.2.3.4 5400 7300 100", "up P1",
-				"coord P1 1.2.3.4 1000 1000 100", "coord P1 1.2.3.4 5000 1200 100", "up P1");
+				"coord P1 1.2.3.4 1000 1000 100", "coord P1 1.2.3.4 5000 1200 100", "up P1",
+				"coord P1 1.2.3.4 1200 7000 100", "coord P1 1.2.3.4 5200 7100 100", "up P1");
 
 			Assert.True(drawForm.Initialized);
 			Assert.Equal(screen.Size, drawForm.Size);
 			var stroke = PixelsOf(drawForm, Color.Blue);
-			Assert.Contains(stroke, p => p.X == screen.Width / 2);
-			Assert.All(stroke, p => Assert.InRange(p.Y, (int)(screen.Height * 0.1) - 1, (int)(screen.Height * 0.1) + 1));
+			int[] targetRows = { (int)(screen.Height * 0.1), (int)(screen.Height * 0.9) };
+			Assert.All(stroke, p => Assert.Contains(targetRows, row => Math.Abs(p.Y - row) <= 1));
+			foreach (int row in targetRows)
+			{
+				var line = stroke.Where(p => Math.Abs(p.Y - row) <= 1).ToList();
+				Assert.InRange(line.Min(p => p.X), (int)(screen.Width * 0.1) - 2, (int)(screen.Width * 0.1) + 2);
+				Assert.InRange(line.Max(p => p.X), (int)(screen.Width * 0.9) - 2, (int)(screen.Width * 0.9) + 2);
+			}
 			// and the picture shows it
 			Assert.All(stroke, p => Assert.True(drawForm.Controls[0].Bounds.Contains(p)));
 		}
