@@ -11,7 +11,7 @@ packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages:
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 passed=0 failed=0
 for tests in */tests/bin/Debug/net48/*.Tests.dll; do
-  out=$(xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$tests" -nologo -noshadow 2>&1)
+  out=$(timeout 600 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" "$tests" -nologo -noshadow 2>&1)
   echo "$out"
   summary=$(echo "$out" | grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' | tail -1)
   if [ -z "$summary" ]; then
