@@ -211,6 +211,7 @@ Function TestAnotoServicePenRequest()
 
         Catch e As Exception
             errorMessage = e.Message
+            If Not (fichier Is Nothing) Then fichier.Close()
             Return (1)
         End Try
 
