@@ -160,14 +160,18 @@ namespace StreamerTestCs
 			{
 				grBackground.Dispose();
 			}
+			this.drawPicBox.BackgroundImage?.Dispose();
 			// The bitmap matches the whole form size, not the picture box, so it covers the client
 			// area even as the box is anchored and resized.
 			this.drawPicBox.BackgroundImage = new Bitmap(this.Width, this.Height);
 			grBackground = Graphics.FromImage(this.drawPicBox.BackgroundImage);
 			grBackground.SmoothingMode = SmoothingMode.AntiAlias;
-			// Disposing the old Graphics first and then drawing onto a fresh bitmap means any
-			// earlier strokes are dropped; callers use this as a full clear.
-			grBackground.FillRectangle(new SolidBrush(drawWindowBackgroundColor), 0, 0, this.Width, this.Height);
+			// Disposing the old Graphics and bitmap first and then drawing onto a fresh bitmap means
+			// any earlier strokes are dropped; callers use this as a full clear.
+			using (SolidBrush brush = new SolidBrush(drawWindowBackgroundColor))
+			{
+				grBackground.FillRectangle(brush, 0, 0, this.Width, this.Height);
+			}
 		}
 
 		public void SetTargetPoint(int x, int y)
@@ -314,7 +318,10 @@ namespace StreamerTestCs
 				// The orientation view redraws from scratch each time, so only the current eraser
 				// outline and centre dot are shown.
 				ClearBackgroundImage();
-				grBackground.FillEllipse(new SolidBrush(anotoPen.color), val2.X - 2, val2.Y - 2, 4, 4);
+				using (SolidBrush brush = new SolidBrush(anotoPen.color))
+				{
+					grBackground.FillEllipse(brush, val2.X - 2, val2.Y - 2, 4, 4);
+				}
 				Point[] array = anotoPen.GetEraserPad(val, dirX, dirY);
 				ScaleEraserPolygon(ref array);
 				grBackground.DrawPolygon(val3, array);
@@ -370,11 +377,14 @@ namespace StreamerTestCs
 				// filled with the background colour.
 				if (interpolInfo.Inverted)
 				{
-					grBackground.FillPolygon(new SolidBrush(Color.Green), eraserPad);
+					grBackground.FillPolygon(Brushes.Green, eraserPad);
 				}
 				else
 				{
-					grBackground.FillPolygon(new SolidBrush(drawWindowBackgroundColor), eraserPad);
+					using (SolidBrush brush = new SolidBrush(drawWindowBackgroundColor))
+					{
+						grBackground.FillPolygon(brush, eraserPad);
+					}
 				}
 				this.drawPicBox.Invalidate(GetBoundingBox(eraserPad, null));
 				grBackground.SmoothingMode = smoothingMode;

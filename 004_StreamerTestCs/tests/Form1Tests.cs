@@ -1,6 +1,7 @@
 using System;
 using System.Drawing;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
 using static StreamerTestCs.Tests.WindowsTestHelpers;
@@ -66,6 +67,11 @@ namespace StreamerTestCs.Tests
 			string log = Find<TextBox>(form1, "logTxtBx").Text;
 			Assert.Contains("Pen connected: P1 (Paper, pen)", log);
 			Assert.Contains("Battery warning: P1", log);
+			// C clears the picture and lets the one it replaces go.
+			Image drawn = drawForm.Controls[0].BackgroundImage;
+			typeof(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(drawForm, new object[] { new KeyEventArgs(Keys.C) });
+			Assert.Empty(PixelsOf(drawForm, Color.Blue));
+			Assert.Throws<ArgumentException>(() => drawn.Width);
 			drawForm.Close();
 			Assert.True(Find<Button>(form1, "drawBtn").Enabled);
 			Assert.True(form1.MainMenuStrip.Items["resizeMenuItem"].Enabled);
