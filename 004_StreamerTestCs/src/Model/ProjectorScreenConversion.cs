@@ -109,10 +109,11 @@ namespace StreamerTestCs.Model
 			_drawForm.ClearBackgroundImage();
 			// The target is a 50 pixel red disc centered on the point, crossed by 48 pixel black
 			// lines.
-			_drawForm.grBackground.FillEllipse(new SolidBrush(Color.Red), screenPoints[targetNbr].X - 25, screenPoints[targetNbr].Y - 25, 50, 50); 
+			_drawForm.grBackground.FillEllipse(Brushes.Red, screenPoints[targetNbr].X - 25, screenPoints[targetNbr].Y - 25, 50, 50); 
 			Pen myPen = new Pen(Color.Black, 1);
 			_drawForm.grBackground.DrawLine(myPen, screenPoints[targetNbr].X - 24, screenPoints[targetNbr].Y, screenPoints[targetNbr].X + 24, screenPoints[targetNbr].Y);
 			_drawForm.grBackground.DrawLine(myPen, screenPoints[targetNbr].X, screenPoints[targetNbr].Y - 24, screenPoints[targetNbr].X, screenPoints[targetNbr].Y + 24);
+			myPen.Dispose();
 			_drawForm.Invalidate();
 		}
 
