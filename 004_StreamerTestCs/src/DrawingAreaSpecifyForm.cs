@@ -115,7 +115,8 @@ namespace StreamerTestCs
 			}
 			
 			//Set tooltip
-			ToolTip tip = new ToolTip();
+			components = new Container();
+			ToolTip tip = new ToolTip(components);
 			tip.SetToolTip(marginGrpBx, "Set the coordinate of the upperleft corner");
 			
 		}

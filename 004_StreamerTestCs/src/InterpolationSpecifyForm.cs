@@ -25,8 +25,9 @@ namespace StreamerTestCs {
 			// spline.
 			precisionTxtBx.Text = _interInfo.Precision.ToString();
 			// create tool tip messages
-			ToolTip precisionTip = new ToolTip();
-			ToolTip invertTip = new ToolTip();
+			components = new System.ComponentModel.Container();
+			ToolTip precisionTip = new ToolTip(components);
+			ToolTip invertTip = new ToolTip(components);
 			precisionTip.SetToolTip (precisionLbl,
 				"Specify the maximum distance between two generated points");
 			invertTip.SetToolTip (invertChkBx,
