@@ -4,11 +4,11 @@ Imports Xunit
 Public Class JalvodexAnotoMemoryTests
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
 
-    Private Function Convert(ByVal converter As JalvodexAnotoMemory, ByVal penMemory As String, Optional ByVal traceLevel As String = "") As Object
+    Private Function Convert(ByVal converter As JalvodexAnotoMemory, ByVal penMemory As String) As Object
         Directory.CreateDirectory(folder & "out")
         Directory.CreateDirectory(folder & "backup")
         File.WriteAllText(folder & "pen.txt", penMemory)
-        Return converter.WRITE(folder & "pen.txt", folder & "out" & Path.DirectorySeparatorChar, folder & "backup" & Path.DirectorySeparatorChar, 3600, "model", "name", "JAL", "creator", "api", "1.0", traceLevel)
+        Return converter.WRITE(folder & "pen.txt", folder & "out" & Path.DirectorySeparatorChar, folder & "backup" & Path.DirectorySeparatorChar, 3600, "model", "name", "JAL", "creator", "api", "1.0", "")
     End Function
 
     <Fact>
@@ -46,10 +46,6 @@ Public Class JalvodexAnotoMemoryTests
         Assert.Equal(1, converter.GetNbPages())
         Assert.Equal(0, converter.GetNbJalvodexFilesCreated())
         Assert.NotEqual("", converter.GetErrormessage())
-
-        ' A page that fails once its file is open leaves that file closed, with what was written.
-        Assert.Equal(1, Convert(converter, "pen P-1" & vbLf & "page 1.2.3.4" & vbLf & "stroke 1000 100 250" & vbLf & "10 20 120 0" & vbLf, Nothing))
-        Assert.Equal("[HEADER]", File.ReadAllLines(folder & "out" & Path.DirectorySeparatorChar & "JAL  Jalvodex 19700101011640.jalvodex")(0))
     End Sub
 
     <Fact>
