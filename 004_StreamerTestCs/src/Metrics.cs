@@ -16,28 +16,28 @@ namespace StreamerTestCs
 		{
 			private const String DOC_MODULE_DLL = "afpdocument_win32_dyn_2.5.0.0_10.dll";
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metMM2AU(float iMM);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
-			public static extern int metIN2AU(float iAU);
+			[DllImport(DOC_MODULE_DLL)]
+			public static extern int metIN2AU(float iIN);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metPT2AU(float iPT);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metAD2AU(float iAD);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metAU2MM(float iAU);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metAU2IN(float iAU);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metAU2PT(float iAU);
 
-			[DllImport("afpdocument_win32_dyn_2.5.0.0_10.dll")]
+			[DllImport(DOC_MODULE_DLL)]
 			public static extern int metAU2AD(float iAU);
 		}
 
@@ -64,7 +64,7 @@ namespace StreamerTestCs
 		/// </summary>
 		public static double convertToAU(DrawAreaInfo.Units unit, float value)
 		{
-			double result = default(double);
+			double result;
 			if (unit == DrawAreaInfo.Units.ANOTO_DOT)
 			{
 				result = AD2AU(value);
@@ -87,8 +87,7 @@ namespace StreamerTestCs
 			}
 			else
 			{
-				double num = (int)(float)value;
-				result = num;
+				result = (int)value;
 			}
 			return result;
 		}
@@ -98,58 +97,42 @@ namespace StreamerTestCs
 		/// </summary>
 		public static int MM2AU(float iMM)
 		{
-			int result = default(int);
-			result = NativeMethods.metMM2AU(iMM);
-			return result;
+			return NativeMethods.metMM2AU(iMM);
 		}
 
-		public static int IN2AU(float iAU)
+		public static int IN2AU(float iIN)
 		{
-			int result = default(int);
-			result = NativeMethods.metIN2AU(iAU);
-			return result;
+			return NativeMethods.metIN2AU(iIN);
 		}
 
 		public static int PT2AU(float iPT)
 		{
-			int result = default(int);
-			result = NativeMethods.metPT2AU(iPT);
-			return result;
+			return NativeMethods.metPT2AU(iPT);
 		}
 
 		public static int AD2AU(float iAD)
 		{
-			int result = default(int);
-			result = NativeMethods.metAD2AU(iAD);
-			return result;
+			return NativeMethods.metAD2AU(iAD);
 		}
 
 		public static int AU2MM(float iAU)
 		{
-			int result = default(int);
-			result = NativeMethods.metAU2MM(iAU);
-			return result;
+			return NativeMethods.metAU2MM(iAU);
 		}
 
 		public static int AU2IN(float iAU)
 		{
-			int result = default(int);
-			result = NativeMethods.metAU2IN(iAU);
-			return result;
+			return NativeMethods.metAU2IN(iAU);
 		}
 
 		public static int AU2PT(float iAU)
 		{
-			int result = default(int);
-			result = NativeMethods.metAU2PT(iAU);
-			return result;
+			return NativeMethods.metAU2PT(iAU);
 		}
 
 		public static int AU2AD(float iAU)
 		{
-			int result = default(int);
-			result = NativeMethods.metAU2AD(iAU);
-			return result;
+			return NativeMethods.metAU2AD(iAU);
 		}
 	}
 }
