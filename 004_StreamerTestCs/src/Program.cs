@@ -27,8 +27,8 @@ namespace StreamerTestCs
 		{
 			if (!(args.ExceptionObject is ThreadAbortException))
 			{
-				Exception val = args.ExceptionObject as Exception;
-				MessageBox.Show(val.ToString());
+				Exception exception = args.ExceptionObject as Exception;
+				MessageBox.Show(exception.ToString());
 			}
 		}
 	}
