@@ -34,7 +34,6 @@ namespace StreamerTestCs
 		{
 			// Re-enables the main form's controls on every dispose, including finalizer-driven
 			// calls with disposing false.
-			Form1 form1 = (Form1)ParentForm;
 			mainForm.EnableDrawButton();
 			mainForm.EnableShowMenu();
 			mainForm.EnableResizeMenu();
@@ -211,28 +210,28 @@ namespace StreamerTestCs
 			}
 			try
 			{
-				int num = 1;
+				int brushWidth = BALLPOINT_BRUSH_WIDTH;
 				if (anotoPen.penTipType == AnotoGenericStreamer.PenTipType.Marker)
 				{
-					num = 2;
+					brushWidth = MARKER_BRUSH_WIDTH;
 				}
-				Pen val = new Pen(anotoPen.color, (float)num);
-				Point val2 = new Point(anotoPen.lastX, anotoPen.lastY);
-				Point val3 = new Point((int)x2, (int)y2);
-				grBackground.DrawLine(val, val2, val3);
-				val.Dispose();
+				Pen pen = new Pen(anotoPen.color, brushWidth);
+				Point lastPoint = new Point(anotoPen.lastX, anotoPen.lastY);
+				Point newPoint = new Point((int)x2, (int)y2);
+				grBackground.DrawLine(pen, lastPoint, newPoint);
+				pen.Dispose();
 				anotoPen.lastX = (int)x2;
 				anotoPen.lastY = (int)y2;
 				anotoPen.penDown = true;
 				// The dirty rectangle is padded by one pixel on each side so the anti-aliased and
 				// marker-width edges are repainted too. Example: a line from (10,20) to (15,18)
 				// invalidates x 9..16, y 17..21.
-				int num2 = Math.Min(val2.X, val3.X) - 1;
-				int num3 = Math.Min(val2.Y, val3.Y) - 1;
-				int num4 = Math.Max(val2.X, val3.X) + 1;
-				int num5 = Math.Max(val2.Y, val3.Y) + 1;
-				Rectangle val4 = new Rectangle(num2, num3, num4 - num2, num5 - num3);
-				this.drawPicBox.Invalidate(val4);
+				int left = Math.Min(lastPoint.X, newPoint.X) - 1;
+				int top = Math.Min(lastPoint.Y, newPoint.Y) - 1;
+				int right = Math.Max(lastPoint.X, newPoint.X) + 1;
+				int bottom = Math.Max(lastPoint.Y, newPoint.Y) + 1;
+				Rectangle dirtyRectangle = new Rectangle(left, top, right - left, bottom - top);
+				this.drawPicBox.Invalidate(dirtyRectangle);
 			}
 			catch (Exception ex)
 			{
@@ -253,7 +252,6 @@ namespace StreamerTestCs
 				{
 					return;
 				}
-				new Point(x, y);
 				SmoothingMode smoothingMode = grBackground.SmoothingMode;
 				// Antialiasing is turned off while erasing so the filled pad has hard edges and
 				// leaves no half-blended stroke pixels; the prior mode is restored afterwards,
@@ -312,31 +310,31 @@ namespace StreamerTestCs
 			}
 			try
 			{
-				Point val = new Point(x, y);
-				Point val2 = new Point((int)x2, (int)y2);
-				Pen val3 = new Pen(anotoPen.color, 1f);
+				Point penPoint = new Point(x, y);
+				Point screenPoint = new Point((int)x2, (int)y2);
+				Pen outlinePen = new Pen(anotoPen.color, 1f);
 				// The orientation view redraws from scratch each time, so only the current eraser
 				// outline and centre dot are shown.
 				ClearBackgroundImage();
 				using (SolidBrush brush = new SolidBrush(anotoPen.color))
 				{
-					grBackground.FillEllipse(brush, val2.X - 2, val2.Y - 2, 4, 4);
+					grBackground.FillEllipse(brush, screenPoint.X - 2, screenPoint.Y - 2, 4, 4);
 				}
-				Point[] array = anotoPen.GetEraserPad(val, dirX, dirY);
-				ScaleEraserPolygon(ref array);
-				grBackground.DrawPolygon(val3, array);
-				val3.Dispose();
+				Point[] eraserPad = anotoPen.GetEraserPad(penPoint, dirX, dirY);
+				ScaleEraserPolygon(ref eraserPad);
+				grBackground.DrawPolygon(outlinePen, eraserPad);
+				outlinePen.Dispose();
 				anotoPen.lastX = (int)x2;
 				anotoPen.lastY = (int)y2;
 				anotoPen.penDown = true;
-				Point[] array2 = new Point[2];
-				array2[0].X = val2.X - 2;
-				array2[0].Y = val2.Y - 2;
-				array2[1].X = val2.X + 2;
-				array2[1].Y = val2.Y + 2;
+				Point[] dotCorners = new Point[2];
+				dotCorners[0].X = screenPoint.X - 2;
+				dotCorners[0].Y = screenPoint.Y - 2;
+				dotCorners[1].X = screenPoint.X + 2;
+				dotCorners[1].Y = screenPoint.Y + 2;
 				// The 2x2 corners of the centre dot are added so the invalidated area covers the
 				// dot as well as the polygon.
-				Rectangle boundingBox = GetBoundingBox(array, array2);
+				Rectangle boundingBox = GetBoundingBox(eraserPad, dotCorners);
 				this.drawPicBox.Invalidate(boundingBox);
 			}
 			catch (Exception ex)
@@ -368,8 +366,8 @@ namespace StreamerTestCs
 		{
 			if (anotoPen != null && anotoPen.penDown)
 			{
-				Point val = new Point(x, y);
-				Point[] eraserPad = anotoPen.GetEraserPad(val, dirX, dirY);
+				Point origin = new Point(x, y);
+				Point[] eraserPad = anotoPen.GetEraserPad(origin, dirX, dirY);
 				SmoothingMode smoothingMode = grBackground.SmoothingMode;
 				grBackground.SmoothingMode = SmoothingMode.None;
 				ScaleEraserPolygon(ref eraserPad);
@@ -397,33 +395,31 @@ namespace StreamerTestCs
 		/// </summary>
 		private void SortPoints(ref Point[] polygon)
 		{
-			double num = default(double);
-			double num2 = default(double);
-			double[] array = new double[polygon.Length];
-			Point[] array2 = new Point[polygon.Length];
-			num = 0.0;
-			num2 = 0.0;
+			double[] angles = new double[polygon.Length];
+			Point[] sorted = new Point[polygon.Length];
+			double centerX = 0.0;
+			double centerY = 0.0;
 			for (int i = 0; i < polygon.Length; i++)
 			{
-				num += (double)polygon[i].X;
-				num2 += (double)polygon[i].Y;
+				centerX += polygon[i].X;
+				centerY += polygon[i].Y;
 			}
-			num /= (double)polygon.Length;
-			num2 /= (double)polygon.Length;
-			int[] array3 = new int[polygon.Length];
+			centerX /= polygon.Length;
+			centerY /= polygon.Length;
+			int[] indices = new int[polygon.Length];
 			for (int j = 0; j < polygon.Length; j++)
 			{
-				array[j] = Math.Atan2((double)polygon[j].Y - num2, (double)polygon[j].X - num);
-				array3[j] = j;
+				angles[j] = Math.Atan2(polygon[j].Y - centerY, polygon[j].X - centerX);
+				indices[j] = j;
 			}
 			// Sorting the angle array with the index array as items reorders both together, giving
 			// the original indices in angle order.
-			Array.Sort(array, array3);
+			Array.Sort(angles, indices);
 			for (int k = 0; k < polygon.Length; k++)
 			{
-				array2[k] = polygon[array3[k]];
+				sorted[k] = polygon[indices[k]];
 			}
-			polygon = array2;
+			polygon = sorted;
 		}
 
 		private void ScaleEraserPolygon(ref Point[] eraserPolygon)
@@ -444,34 +440,32 @@ namespace StreamerTestCs
 		/// </summary>
 		private Rectangle GetBoundingBox(Point[] eraserPolygon, Point[] origin)
 		{
-			Rectangle result;
-			int val = eraserPolygon[0].X;
-			int val2 = eraserPolygon[0].Y;
-			int val3 = eraserPolygon[0].X;
-			int val4 = eraserPolygon[0].Y;
+			int minX = eraserPolygon[0].X;
+			int minY = eraserPolygon[0].Y;
+			int maxX = eraserPolygon[0].X;
+			int maxY = eraserPolygon[0].Y;
 			for (int i = 1; i < eraserPolygon.Length; i++)
 			{
-				val = Math.Min(val, eraserPolygon[i].X);
-				val3 = Math.Max(val3, eraserPolygon[i].X);
-				val2 = Math.Min(val2, eraserPolygon[i].Y);
-				val4 = Math.Max(val4, eraserPolygon[i].Y);
+				minX = Math.Min(minX, eraserPolygon[i].X);
+				maxX = Math.Max(maxX, eraserPolygon[i].X);
+				minY = Math.Min(minY, eraserPolygon[i].Y);
+				maxY = Math.Max(maxY, eraserPolygon[i].Y);
 			}
 			if (origin != null)
 			{
 				for (int j = 0; j < origin.Length; j++)
 				{
-					val = Math.Min(val, origin[j].X);
-					val3 = Math.Max(val3, origin[j].X);
-					val2 = Math.Min(val2, origin[j].Y);
-					val4 = Math.Max(val4, origin[j].Y);
+					minX = Math.Min(minX, origin[j].X);
+					maxX = Math.Max(maxX, origin[j].X);
+					minY = Math.Min(minY, origin[j].Y);
+					maxY = Math.Max(maxY, origin[j].Y);
 				}
 			}
-			val--;
-			val3++;
-			val2--;
-			val4++;
-			result = new Rectangle(val, val2, val3 - val, val4 - val2);
-			return result;
+			minX--;
+			maxX++;
+			minY--;
+			maxY++;
+			return new Rectangle(minX, minY, maxX - minX, maxY - minY);
 		}
 
 		private void DrawForm_KeyDown(object sender, KeyEventArgs e)
