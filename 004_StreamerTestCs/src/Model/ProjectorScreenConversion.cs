@@ -127,22 +127,22 @@ namespace StreamerTestCs.Model
 			double a, b, c, d, e, f, g, h, i, j, k, l, m, n, o, p, q, r, s, t, u, v, w, x;
 			double anotoCoord0X, anotoCoord0Y, anotoCoord1X, anotoCoord1Y, anotoCoord2X, anotoCoord2Y, anotoCoord3X, anotoCoord3Y;
 			double screenCoord0X, screenCoord0Y, screenCoord1X, screenCoord1Y, screenCoord2X, screenCoord2Y, screenCoord3X, screenCoord3Y;
-			anotoCoord0X = (double)anotoCoord[0].X;
-			anotoCoord0Y = (double)anotoCoord[0].Y;
-			anotoCoord1X = (double)anotoCoord[1].X;
-			anotoCoord1Y = (double)anotoCoord[1].Y;
-			anotoCoord2X = (double)anotoCoord[2].X;
-			anotoCoord2Y = (double)anotoCoord[2].Y;
-			anotoCoord3X = (double)anotoCoord[3].X;
-			anotoCoord3Y = (double)anotoCoord[3].Y;
-			screenCoord0X = (double)screenCoord[0].X;
-			screenCoord0Y = (double)screenCoord[0].Y;
-			screenCoord1X = (double)screenCoord[1].X;
-			screenCoord1Y = (double)screenCoord[1].Y;
-			screenCoord2X = (double)screenCoord[2].X;
-			screenCoord2Y = (double)screenCoord[2].Y;
-			screenCoord3X = (double)screenCoord[3].X;
-			screenCoord3Y = (double)screenCoord[3].Y;
+			anotoCoord0X = anotoCoord[0].X;
+			anotoCoord0Y = anotoCoord[0].Y;
+			anotoCoord1X = anotoCoord[1].X;
+			anotoCoord1Y = anotoCoord[1].Y;
+			anotoCoord2X = anotoCoord[2].X;
+			anotoCoord2Y = anotoCoord[2].Y;
+			anotoCoord3X = anotoCoord[3].X;
+			anotoCoord3Y = anotoCoord[3].Y;
+			screenCoord0X = screenCoord[0].X;
+			screenCoord0Y = screenCoord[0].Y;
+			screenCoord1X = screenCoord[1].X;
+			screenCoord1Y = screenCoord[1].Y;
+			screenCoord2X = screenCoord[2].X;
+			screenCoord2Y = screenCoord[2].Y;
+			screenCoord3X = screenCoord[3].X;
+			screenCoord3Y = screenCoord[3].Y;
 
 			// Every term pairs point 0 with point 1, 2 or 3, eliminating unknowns relative to
 			// point 0.
