@@ -11,25 +11,25 @@ namespace DorraTro
     public sealed class _IStreamerManagerEvents_SinkHelper : _IStreamerManagerEvents
     {
 
-        public void PenConnected([In] ulong a, [In] long b)
+        public void PenConnected([In] ulong penId, [In] long time)
         {
             // Copy the field to a local first so a handler removed on another thread between the
             // null check and the call cannot cause a null invocation.
             _IStreamerManagerEvents_PenConnectedEventHandler eventHandlerDelegate = this.m_PenConnectedDelegate;
             if (eventHandlerDelegate != null)
             {
-                eventHandlerDelegate(a, b);
+                eventHandlerDelegate(penId, time);
                 return;
             }
         }
 
 
-        public void PenDisconnected([In] ulong a, [In] long b)
+        public void PenDisconnected([In] ulong penId, [In] long time)
         {
             _IStreamerManagerEvents_PenDisconnectedEventHandler eventHandlerDelegate = this.m_PenDisconnectedDelegate;
             if (eventHandlerDelegate != null)
             {
-                eventHandlerDelegate(a, b);
+                eventHandlerDelegate(penId, time);
                 return;
             }
         }
@@ -38,23 +38,23 @@ namespace DorraTro
         /// <summary>
         /// Argument order matches the delegate: pen id, time, page, x, y, force.
         /// </summary>
-        public void NewCoordinate([In] ulong a, [In] long b, [In] ulong c, [In] int d, [In] int e, byte f)
+        public void NewCoordinate([In] ulong penId, [In] long time, [In] ulong page, [In] int x, [In] int y, byte force)
         {
             _IStreamerManagerEvents_NewCoordinateEventHandler eventHandlerDelegate = this.m_NewCoordinateDelegate;
             if (eventHandlerDelegate != null)
             {
-                eventHandlerDelegate(a, b, c, d, e, f);
+                eventHandlerDelegate(penId, time, page, x, y, force);
                 return;
             }
         }
 
 
-        public void PenUp([In] ulong a, [In] long b)
+        public void PenUp([In] ulong penId, [In] long time)
         {
             _IStreamerManagerEvents_PenUpEventHandler eventHandlerDelegate = this.m_PenUpDelegate;
             if (eventHandlerDelegate != null)
             {
-                eventHandlerDelegate(a, b);
+                eventHandlerDelegate(penId, time);
                 return;
             }
         }
