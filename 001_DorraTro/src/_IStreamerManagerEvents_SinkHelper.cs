@@ -19,7 +19,6 @@ namespace DorraTro
             if (eventHandlerDelegate != null)
             {
                 eventHandlerDelegate(penId, time);
-                return;
             }
         }
 
@@ -30,7 +29,6 @@ namespace DorraTro
             if (eventHandlerDelegate != null)
             {
                 eventHandlerDelegate(penId, time);
-                return;
             }
         }
 
@@ -44,7 +42,6 @@ namespace DorraTro
             if (eventHandlerDelegate != null)
             {
                 eventHandlerDelegate(penId, time, page, x, y, force);
-                return;
             }
         }
 
@@ -55,7 +52,6 @@ namespace DorraTro
             if (eventHandlerDelegate != null)
             {
                 eventHandlerDelegate(penId, time);
-                return;
             }
         }
 
