@@ -74,7 +74,7 @@ namespace StreamerTestCs
 			this.ResumeLayout(false);
 		}
 
-		private delegate void SimpleGetCallback();
+		private delegate void ClearBackgroundImageCallback();
 
 		private delegate void SetTargetPointCallback(int x, int y);
 
@@ -151,7 +151,7 @@ namespace StreamerTestCs
 		{
 			if (this.drawPicBox.InvokeRequired)
 			{
-				SimpleGetCallback method = ClearBackgroundImage;
+				ClearBackgroundImageCallback method = ClearBackgroundImage;
 				this.Invoke(method, new object[0]);
 				return;
 			}
